@@ -441,8 +441,8 @@ Public Class MacroTool
         Try
             ' Convert.ToInt32 throws on empty, non-numeric or out-of-range text. The Catch leaves
             ' the sequence unchanged. Input is normalised, so " 0250" becomes "SLP:250".
-            Dim Sleepnum = Convert.ToInt32(SleepNum.Text)
-            KeySet("SLP:" & Sleepnum)
+            Dim SleepTime = Convert.ToInt32(SleepNum.Text)
+            KeySet("SLP:" & SleepTime)
         Catch ex As Exception
 
         End Try

@@ -85,6 +85,8 @@ Public Class TimerTool
     End Sub
 
 
+    Delegate Sub DispatchCallback()
+
     ''' <summary>
     ''' The time must be "h:m:s" with whole numbers. Fewer than three parts, or text CInt cannot
     ''' convert, throws inside the task.

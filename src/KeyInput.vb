@@ -1,0 +1,2 @@
+Class KeyInput
+End Class

@@ -1,0 +1,2 @@
+Class SystemInfo
+End Class
