@@ -1,0 +1,78 @@
+Imports Microsoft.Win32
+
+''' <summary>Execution, with ComSpec pointed at stubs/cmd.</summary>
+Public Class ExecutionTests
+    Implements IDisposable
+
+    Private ReadOnly exe As New Execution
+    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    Private ReadOnly keyPath As String = "Software\GameAssistanceTests\" & Path.GetRandomFileName()
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("ComSpec", Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/cmd")))
+        Directory.CreateDirectory(dir)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(dir, True)
+        Registry.CurrentUser.DeleteSubKeyTree(keyPath, False)
+    End Sub
+
+    <Fact>
+    Public Sub CmdReturnsTheCommandsOutput()
+        Assert.Equal("hello" & vbLf, exe.Cmd("echo hello"))
+    End Sub
+
+    <Fact>
+    Public Sub CmdRunsEachLineAndReturnsTheLastOutput()
+        Dim first = Path.Combine(dir, "first.txt")
+        Assert.Equal("last" & vbLf, exe.Cmd("echo first > " & first & vbLf & "echo last"))
+        For i = 1 To 50
+            If IO.File.Exists(first) AndAlso IO.File.ReadAllText(first) <> "" Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal("first" & vbLf, IO.File.ReadAllText(first))
+        Assert.Equal("null", exe.Cmd(""))
+    End Sub
+
+    <Fact>
+    Public Sub EchoTxtWritesEscapedLinesToAFile()
+        Dim name = Path.Combine(dir, "echo out.txt")
+        IO.File.WriteAllText(name, "old" & vbLf)
+        exe.EchoTxt("a&b<c>d" & vbLf & "(e)|f%g%", name)
+        Assert.Equal({"a&b<c>d", "(e)|f%g%"}, IO.File.ReadAllLines(name))
+        exe.EchoTxt("more", name, True)
+        Assert.Equal({"a&b<c>d", "(e)|f%g%", "more"}, IO.File.ReadAllLines(name))
+        Assert.Equal("null", exe.EchoTxt("x", "a" & vbNullChar & "b"))
+    End Sub
+
+    <Fact>
+    Public Sub RegSetWritesEachKindAndRegDelRemovesAValue()
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "sz", "REG_SZ", "text", True)
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "dword", "REG_DWORD", "42", True)
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "qword", "REG_QWORD", "5000000000", True)
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "expand", "REG_EXPAND_SZ", "%HOME%/x", True)
+        exe.RegDel("HKEY_CURRENT_USER", keyPath, "sz")
+        Using key = Registry.CurrentUser.OpenSubKey(keyPath)
+            Assert.Null(key.GetValue("sz"))
+            Assert.Equal(42, key.GetValue("dword"))
+            Assert.Equal(RegistryValueKind.DWord, key.GetValueKind("dword"))
+            Assert.Equal(5000000000L, key.GetValue("qword"))
+            Assert.Equal(RegistryValueKind.QWord, key.GetValueKind("qword"))
+            Assert.Equal("%HOME%/x", key.GetValue("expand", Nothing, RegistryValueOptions.DoNotExpandEnvironmentNames))
+            Assert.Equal(RegistryValueKind.ExpandString, key.GetValueKind("expand"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RegSetWritesStringsAndNothingUnderAnUnknownHive()
+        exe.RegSet("HKEY_NOWHERE", keyPath, "sz", "REG_SZ", "text", True)
+        Assert.Null(Registry.CurrentUser.OpenSubKey(keyPath))
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "sz", "REG_SZ", "text", True)
+        Using key = Registry.CurrentUser.OpenSubKey(keyPath)
+            Assert.Equal("text", key.GetValue("sz"))
+            Assert.Equal(RegistryValueKind.String, key.GetValueKind("sz"))
+        End Using
+    End Sub
+
+End Class
