@@ -108,6 +108,9 @@ Public Class MacroTool
     Private Sub Window2_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded 'ウィンドウロード時
         ShowMouseWindow()
         Dim selectedItems As MainWindow.ScheduleItemClass = MainForm.MacroList.SelectedItems(0)
+        ' Captured before MacroTitle.Text is set, whose TextChanged assigns it to the label, and
+        ' before SystemColor, which replaces it with the accent text brush when enabled.
+        FirstMacroNameColor = TitleLabel.Foreground
         ' Must be set before MacroTitle.Text, because setting Text raises TextChanged, which
         ' compares against FirstMacroName.
         FirstMacroName = selectedItems.MacroName 'マクロ名（重複確認用）
@@ -118,9 +121,6 @@ Public Class MacroTool
         UpdateKeyTextBlock()
         UpdateLayout()
 
-        ' Captured after layout and before SystemColor, which replaces it with the accent text
-        ' brush when enabled.
-        FirstMacroNameColor = TitleLabel.Foreground
         SystemColor()    'システムのアクセントカラー
         ' Runs last. Until then LanguageID keeps the value left by the previous window, or 0.
         LanguageSelectionChange()
