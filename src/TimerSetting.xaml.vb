@@ -30,7 +30,7 @@ Public Class TimerSetting
     Private Shared FirstMacroName As String = Nothing
     ''' <summary>
     ''' These are Shared, so they belong to the class rather than to one dialog. The macro state is
-    ''' captured once per process, and every later TimerSetting restores that first value.
+    ''' captured at each dialog's first activation, and firstTime is set back when it closes.
     ''' </summary>
     Private Shared FirstMacroTask As Boolean = False
     Private Shared firstTime As Boolean = True
@@ -62,6 +62,10 @@ Public Class TimerSetting
     ''' </summary>
     Private Sub Window2_DeActivated() Handles MyBase.Deactivated
         MainForm.EnableMacro.IsChecked = FirstMacroTask
+    End Sub
+
+    Private Sub Window2_Closed() Handles MyBase.Closed
+        firstTime = True
     End Sub
 
     ''' <summary>

@@ -48,6 +48,9 @@ Public Class TimerTool
     Private Sub Window2_DeActivated() Handles Me.Deactivated
         MainForm.EnableMacro.IsChecked = FirstTimerTask
     End Sub
+    Private Sub Window2_Closed() Handles Me.Closed
+        firstTime = True
+    End Sub
     Private Sub CloseButton_Click(sender As Object, e As RoutedEventArgs)
         Me.Close()
     End Sub
