@@ -16,19 +16,19 @@ Class Execution
 
         Try
             Dim line As String = Nothing
+            Dim results As String = Nothing
             Dim reader As StringReader = New StringReader(command)
             While True
                 line = reader.ReadLine()
-                If line = Nothing Then
+                If line Is Nothing Then
                     Exit While
                 End If
                 Console.WriteLine(line)
                 p.StartInfo.Arguments = "/c" & line
 
                 p.Start()
+                results &= p.StandardOutput.ReadToEnd()
             End While
-
-            Dim results As String = p.StandardOutput.ReadToEnd()
 
             p.WaitForExit()
             p.Close()
@@ -64,7 +64,7 @@ Class Execution
             reader = New StringReader(command)
             While True
                 line = reader.ReadLine()
-                If line = Nothing Then
+                If line Is Nothing Then
                     Exit While
                 End If
                 Console.WriteLine(line)
@@ -72,10 +72,10 @@ Class Execution
                     Throw New ArgumentException("Invalid file name.", "name")
                 End If
                 If key Then
-                    p.StartInfo.Arguments = "/cecho " & EscapeShellText(line) & " >> """ & name & """"
+                    p.StartInfo.Arguments = "/cecho(" & EscapeShellText(line) & " >> """ & name & """"
 
                 Else
-                    p.StartInfo.Arguments = "/cecho " & EscapeShellText(line) & " > """ & name & """"
+                    p.StartInfo.Arguments = "/cecho(" & EscapeShellText(line) & " > """ & name & """"
                     key = True
                 End If
 
@@ -115,7 +115,7 @@ Class Execution
     End Function
 
 
-    Public Sub RegSet(ByVal hkey As String, ByVal key As String, ByVal name As String, ByVal type As String, ByVal data As String, Optional ByRef override As Boolean = False)
+    Public Sub RegSet(ByVal hkey As String, ByVal key As String, ByVal name As String, ByVal type As String, ByVal data As String, Optional ByRef override As Boolean = True)
         Dim RegOpenKey As RegistryKey = Nothing
         Console.WriteLine("import:" & hkey & "/" & key & " key:" & name & " type:" & type & " value:" & data)
         Try
@@ -160,7 +160,7 @@ Class Execution
             Select Case type
                 Case "REG_BINARY"
                     Try
-                        RegOpenKey.SetValue(name, Hex(data), RegistryValueKind.Binary)
+                        RegOpenKey.SetValue(name, Enumerable.Range(0, data.Length \ 2).Select(Function(i) Convert.ToByte(data.Substring(i * 2, 2), 16)).ToArray(), RegistryValueKind.Binary)
                         Console.WriteLine("import success!")
                     Catch ex As Exception
                         Console.WriteLine("reg set-error")
@@ -179,9 +179,9 @@ Class Execution
                     Catch ex As Exception
                         Console.WriteLine("reg set-error")
                     End Try
-                Case "REG_MULUTI_SZ"
+                Case "REG_MULTI_SZ"
                     Try
-                        RegOpenKey.SetValue(name, data, RegistryValueKind.MultiString)
+                        RegOpenKey.SetValue(name, data.Split({"\0"}, StringSplitOptions.None), RegistryValueKind.MultiString)
                         Console.WriteLine("import success!")
                     Catch ex As Exception
                         Console.WriteLine("reg set-error")
@@ -213,6 +213,7 @@ Class Execution
         Catch ex As InsufficientMemoryException
             Console.WriteLine("DataValueエラー")
         End Try
+        RegOpenKey?.Close()
     End Sub
 
     Public Sub RegDel(ByVal hkey As String, ByVal key As String, ByVal name As String)
@@ -220,15 +221,15 @@ Class Execution
         Try
             Select Case hkey
                 Case "HKEY_LOCAL_MACHINE"
-                    RegOpenKey = Registry.LocalMachine.CreateSubKey(key, True)
+                    RegOpenKey = Registry.LocalMachine.OpenSubKey(key, True)
                 Case "HKEY_CURRENT_USER"
-                    RegOpenKey = Registry.CurrentUser.CreateSubKey(key, True)
+                    RegOpenKey = Registry.CurrentUser.OpenSubKey(key, True)
                 Case "HKEY_CLASSES_ROOT"
-                    RegOpenKey = Registry.ClassesRoot.CreateSubKey(key, True)
+                    RegOpenKey = Registry.ClassesRoot.OpenSubKey(key, True)
                 Case "HKEY_USERS"
-                    RegOpenKey = Registry.Users.CreateSubKey(key, True)
+                    RegOpenKey = Registry.Users.OpenSubKey(key, True)
                 Case "HKEY_CURRENT_CONFIG"
-                    RegOpenKey = Registry.CurrentConfig.CreateSubKey(key, True)
+                    RegOpenKey = Registry.CurrentConfig.OpenSubKey(key, True)
                 Case Else
                     Console.WriteLine("Pathエラー")
             End Select
@@ -236,10 +237,11 @@ Class Execution
             Console.WriteLine("PathObjectエラー")
         End Try
         Try
-            RegOpenKey.DeleteValue(name, False)
+            RegOpenKey?.DeleteValue(name, False)
         Catch ex As InvalidOperationException
             Console.WriteLine("RegDeleteエラー")
         End Try
+        RegOpenKey?.Close()
     End Sub
 
 End Class

@@ -99,7 +99,7 @@ Class File
             d2 = Dstr
             d1 += Dstr & "\"
         Next
-        d1 = d1.Replace("\" & d2 & "\", "")
+        d1 = d1.Substring(0, d1.Length - d2.Length - 1)
 
         Console.WriteLine(d1)
 

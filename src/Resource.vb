@@ -6,11 +6,11 @@ Class Resource
 
         Try
             Dim assem As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-            Dim sr As New IO.StreamReader(assem.GetManifestResourceStream(path), System.Text.Encoding.GetEncoding("shift-jis"))
+            Using stream = assem.GetManifestResourceStream(path), sr As New IO.StreamReader(stream, System.Text.Encoding.GetEncoding("shift-jis"))
 
 
-            str = sr.ReadToEnd()
-            sr.Close()
+                str = sr.ReadToEnd()
+            End Using
 
         Catch ex As FileNotFoundException
             Console.WriteLine("[Error]File not found!!")

@@ -9,8 +9,9 @@ Public Class TimerTool
 
     Shared FirstTimerName As String = Nothing
     Shared FirstTimerTask As Boolean = False
-    Shared firstTime As Boolean = True
-    Shared loop_key As Boolean = True
+    Private firstTime As Boolean = True
+    Private loop_key As Boolean = True
+    Private loop_count As Integer = 0
     Private exe As Object = New Execution
     Private rsrc As Object = New Resource
     Private file As Object = New File
@@ -49,7 +50,7 @@ Public Class TimerTool
         MainForm.EnableMacro.IsChecked = FirstTimerTask
     End Sub
     Private Sub Window2_Closed() Handles Me.Closed
-        firstTime = True
+        loop_key = False
     End Sub
     Private Sub CloseButton_Click(sender As Object, e As RoutedEventArgs)
         Me.Close()
@@ -72,8 +73,10 @@ Public Class TimerTool
         '非同期処理
         StopButton.Visibility = Visibility.Visible
         StartButton.Visibility = Visibility.Hidden
-        ' This must be set True before StartTimer, or the loop exits on its first check.
+        ' This must be set True before StartTimer, or the loop exits on its first check. The count
+        ' ends an earlier loop that has not yet reached its next check.
         loop_key = True
+        loop_count += 1
         Call StartTimer()
     End Sub
     Private Async Sub StartTimer()
@@ -96,6 +99,7 @@ Public Class TimerTool
     ''' </summary>
     Public Async Function TimerEXEC(ByVal time As String) As Task
         Console.WriteLine("マクロタスク開始")
+        Dim count As Integer = loop_count
         Await Task.Run(
         Sub()
             Dim second As Integer = 1000
@@ -108,7 +112,7 @@ Public Class TimerTool
             Dim hms_h As String = Nothing
 
             ' Stop, Clear and Setting take effect only at the next check, up to one second later.
-            While loop_key = True
+            While loop_key = True And count = loop_count
                 Dim sw As Stopwatch = New Stopwatch()
                 sw.Start()
                 '時間処理

@@ -24,14 +24,8 @@ Public Class ExecutionTests
     End Sub
 
     <Fact>
-    Public Sub CmdRunsEachLineAndReturnsTheLastOutput()
-        Dim first = Path.Combine(dir, "first.txt")
-        Assert.Equal("last" & vbLf, exe.Cmd("echo first > " & first & vbLf & "echo last"))
-        For i = 1 To 50
-            If IO.File.Exists(first) AndAlso IO.File.ReadAllText(first) <> "" Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.Equal("first" & vbLf, IO.File.ReadAllText(first))
+    Public Sub CmdRunsEveryLineAndReturnsAllTheirOutput()
+        Assert.Equal("first" & vbLf & "last" & vbLf, exe.Cmd("echo first" & vbLf & vbLf & "echo last"))
         Assert.Equal("null", exe.Cmd(""))
     End Sub
 
@@ -39,10 +33,10 @@ Public Class ExecutionTests
     Public Sub EchoTxtWritesEscapedLinesToAFile()
         Dim name = Path.Combine(dir, "echo out.txt")
         IO.File.WriteAllText(name, "old" & vbLf)
-        exe.EchoTxt("a&b<c>d" & vbLf & "(e)|f%g%", name)
-        Assert.Equal({"a&b<c>d", "(e)|f%g%"}, IO.File.ReadAllLines(name))
+        exe.EchoTxt("a&b<c>d" & vbLf & vbLf & "(e)|f%g%", name)
+        Assert.Equal({"a&b<c>d", "", "(e)|f%g%"}, IO.File.ReadAllLines(name))
         exe.EchoTxt("more", name, True)
-        Assert.Equal({"a&b<c>d", "(e)|f%g%", "more"}, IO.File.ReadAllLines(name))
+        Assert.Equal({"a&b<c>d", "", "(e)|f%g%", "more"}, IO.File.ReadAllLines(name))
         Assert.Equal("null", exe.EchoTxt("x", "a" & vbNullChar & "b"))
     End Sub
 
@@ -52,6 +46,8 @@ Public Class ExecutionTests
         exe.RegSet("HKEY_CURRENT_USER", keyPath, "dword", "REG_DWORD", "42", True)
         exe.RegSet("HKEY_CURRENT_USER", keyPath, "qword", "REG_QWORD", "5000000000", True)
         exe.RegSet("HKEY_CURRENT_USER", keyPath, "expand", "REG_EXPAND_SZ", "%HOME%/x", True)
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "binary", "REG_BINARY", "0102FF", True)
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "multi", "REG_MULTI_SZ", "a\0b", True)
         exe.RegDel("HKEY_CURRENT_USER", keyPath, "sz")
         Using key = Registry.CurrentUser.OpenSubKey(keyPath)
             Assert.Null(key.GetValue("sz"))
@@ -61,12 +57,15 @@ Public Class ExecutionTests
             Assert.Equal(RegistryValueKind.QWord, key.GetValueKind("qword"))
             Assert.Equal("%HOME%/x", key.GetValue("expand", Nothing, RegistryValueOptions.DoNotExpandEnvironmentNames))
             Assert.Equal(RegistryValueKind.ExpandString, key.GetValueKind("expand"))
+            Assert.Equal(New Byte() {1, 2, 255}, key.GetValue("binary"))
+            Assert.Equal({"a", "b"}, key.GetValue("multi"))
         End Using
     End Sub
 
     <Fact>
     Public Sub RegSetWritesStringsAndNothingUnderAnUnknownHive()
         exe.RegSet("HKEY_NOWHERE", keyPath, "sz", "REG_SZ", "text", True)
+        exe.RegDel("HKEY_NOWHERE", keyPath, "sz")
         Assert.Null(Registry.CurrentUser.OpenSubKey(keyPath))
         exe.RegSet("HKEY_CURRENT_USER", keyPath, "sz", "REG_SZ", "text", True)
         Using key = Registry.CurrentUser.OpenSubKey(keyPath)
