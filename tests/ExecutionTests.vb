@@ -42,12 +42,12 @@ Public Class ExecutionTests
 
     <Fact>
     Public Sub RegSetWritesEachKindAndRegDelRemovesAValue()
-        exe.RegSet("HKEY_CURRENT_USER", keyPath, "sz", "REG_SZ", "text", True)
-        exe.RegSet("HKEY_CURRENT_USER", keyPath, "dword", "REG_DWORD", "42", True)
-        exe.RegSet("HKEY_CURRENT_USER", keyPath, "qword", "REG_QWORD", "5000000000", True)
-        exe.RegSet("HKEY_CURRENT_USER", keyPath, "expand", "REG_EXPAND_SZ", "%HOME%/x", True)
-        exe.RegSet("HKEY_CURRENT_USER", keyPath, "binary", "REG_BINARY", "0102FF", True)
-        exe.RegSet("HKEY_CURRENT_USER", keyPath, "multi", "REG_MULTI_SZ", "a\0b", True)
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "sz", "REG_SZ", "text")
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "dword", "REG_DWORD", "42")
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "qword", "REG_QWORD", "5000000000")
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "expand", "REG_EXPAND_SZ", "%HOME%/x")
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "binary", "REG_BINARY", "0102FF")
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "multi", "REG_MULTI_SZ", "a\0b")
         exe.RegDel("HKEY_CURRENT_USER", keyPath, "sz")
         Using key = Registry.CurrentUser.OpenSubKey(keyPath)
             Assert.Null(key.GetValue("sz"))
@@ -64,10 +64,10 @@ Public Class ExecutionTests
 
     <Fact>
     Public Sub RegSetWritesStringsAndNothingUnderAnUnknownHive()
-        exe.RegSet("HKEY_NOWHERE", keyPath, "sz", "REG_SZ", "text", True)
+        exe.RegSet("HKEY_NOWHERE", keyPath, "sz", "REG_SZ", "text")
         exe.RegDel("HKEY_NOWHERE", keyPath, "sz")
         Assert.Null(Registry.CurrentUser.OpenSubKey(keyPath))
-        exe.RegSet("HKEY_CURRENT_USER", keyPath, "sz", "REG_SZ", "text", True)
+        exe.RegSet("HKEY_CURRENT_USER", keyPath, "sz", "REG_SZ", "text")
         Using key = Registry.CurrentUser.OpenSubKey(keyPath)
             Assert.Equal("text", key.GetValue("sz"))
             Assert.Equal(RegistryValueKind.String, key.GetValueKind("sz"))
