@@ -14,12 +14,12 @@ Public Class TimerSetting
     Dim MainForm As MainWindow
 
     ''' <summary>
-    ''' f must be a TimerTool and d a MainWindow; CType throws InvalidCastException for any other
-    ''' window type.
+    ''' f must be a TimerTool and d a MainWindow; the assignment throws InvalidCastException for any
+    ''' other window type.
     ''' </summary>
     Public Sub New(ByVal f As Window, ByVal d As Window)
-        TimerForm = CType(f, TimerTool)
-        MainForm = CType(d, MainWindow)
+        TimerForm = f
+        MainForm = d
         InitializeComponent()
         AddHandler MouseLeftButtonDown, Sub()
                                             DragMove()
@@ -209,8 +209,8 @@ Public Class TimerSetting
     Private Sub TimeChange(ByVal key As String)
         ' TimeText must be "h:m:s". Fewer than three parts throws IndexOutOfRangeException, and a
         ' non-numeric part makes CInt throw.
-        Dim aaa() As String = TimeText.Text.Split(":"c)
-        Dim s As Integer = CInt(aaa(2)) : Dim m As Integer = CInt(aaa(1)) : Dim h As Integer = CInt(aaa(0))
+        Dim nums() As String = TimeText.Text.Split(":"c)
+        Dim s As Integer = CInt(nums(2)) : Dim m As Integer = CInt(nums(1)) : Dim h As Integer = CInt(nums(0))
         Dim hh As String = Nothing : Dim mm As String = Nothing : Dim ss As String = Nothing
         Select Case key
             Case "H10"
@@ -285,26 +285,25 @@ Public Class TimerSetting
                     s -= 1
                 End If
         End Select
-        ' ss holds the padded hours and hh the padded seconds. Values under 10 get a leading zero,
-        ' so 7 becomes "07".
+        ' Values under 10 get a leading zero, so 7 becomes "07".
         If h < 10 Then
-            ss = "0" & CStr(h)
+            hh = "0" & h
         Else
-            ss = CStr(h)
+            hh = h
         End If
         If m < 10 Then
-            mm = "0" & CStr(m)
+            mm = "0" & m
         Else
-            mm = CStr(m)
+            mm = m
         End If
         If s < 10 Then
-            hh = "0" & CStr(s)
+            ss = "0" & s
         Else
-            hh = CStr(s)
+            ss = s
         End If
         ' A field outside 0-60 skips its step, but it is still written back unchanged.
-        TimerForm.TimeText.Text = ss & ":" & mm & ":" & hh
-        TimeText.Text = ss & ":" & mm & ":" & hh
+        TimerForm.TimeText.Text = hh & ":" & mm & ":" & ss
+        TimeText.Text = hh & ":" & mm & ":" & ss
     End Sub
 
     Private Sub Preset1SaveButton_Click(ByVal sender As Object, ByVal e As RoutedEventArgs) Handles Preset1SaveButton.Click
