@@ -226,7 +226,6 @@ Public Class MacroTool
     ''' assignment. UpdateKeyTextBlock reads these back as DOWN, UP and CLK.
     ''' </summary>
     Private Sub KeySet(key As String)
-        Dim Key_Str As String = key
         Dim KeyStatus As String = ""
         Dim selectedItems As MainWindow.ScheduleItemClass = MainForm.MacroList.SelectedItems(0)
 
@@ -241,7 +240,7 @@ Public Class MacroTool
         ' Sleep and "~" entries are refused as triggers. The check tests for containment, so any
         ' key string holding those markers is refused.
         If TriggerChkBox.IsChecked = True Then
-            If Key_Str.Contains("SLP:") Then
+            If key.Contains("SLP:") Then
                 If LanguageID = 1 Then
                     MessageBox.Show("このキーはトリガーに設定することはできません。" + Environment.NewLine, "ごちゅうい！", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 ElseIf LanguageID = 2 Then
@@ -249,7 +248,7 @@ Public Class MacroTool
                 End If
                 Exit Sub
 
-            ElseIf Key_Str.Contains("~") Then
+            ElseIf key.Contains("~") Then
                 If LanguageID = 1 Then
                     MessageBox.Show("このキーはトリガーに設定することはできません。" + Environment.NewLine, "ごちゅうい！", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 ElseIf LanguageID = 2 Then
@@ -260,11 +259,10 @@ Public Class MacroTool
             Else
                 ' The trigger list has two slots. The first empty slot is filled, and once slot 0
                 ' is set every new key overwrites slot 1, so a third key replaces the second.
-                Dim Hoge = selectedItems.MacroTriggerList.GetLength(0) - 1
                 If selectedItems.MacroTriggerList(0) = "" Then
-                    selectedItems.MacroTriggerList(0) = Key_Str
+                    selectedItems.MacroTriggerList(0) = key
                 Else
-                    selectedItems.MacroTriggerList(1) = Key_Str
+                    selectedItems.MacroTriggerList(1) = key
                 End If
 
             End If
@@ -281,7 +279,7 @@ Public Class MacroTool
                 NewMacro(i, 0) = selectedItems.MacroKeyList(i, 0)
                 NewMacro(i, 1) = selectedItems.MacroKeyList(i, 1)
             Next
-            NewMacro(CurrentMacro + 1, 0) = Key_Str
+            NewMacro(CurrentMacro + 1, 0) = key
             NewMacro(CurrentMacro + 1, 1) = KeyStatus
             selectedItems.MacroKeyList = NewMacro
 
@@ -628,18 +626,18 @@ Public Class MacroTool
             If .Lang_System.IsSelected Then
                 If .Lang_System.Content = "自動(JP)" Then
                     SystemLanguage(LangJP)
-                    LanguageID = 1
+                    LanguageID = LangJP
                 End If
                 If .Lang_System.Content = "AUTO(US)" Then
                     SystemLanguage(LangEN)
-                    LanguageID = 2
+                    LanguageID = LangEN
                 End If
             ElseIf .Lang_JP.IsSelected Then
                 SystemLanguage(LangJP)
-                LanguageID = 1
+                LanguageID = LangJP
             ElseIf .Lang_EN.IsSelected Then
                 SystemLanguage(LangEN)
-                LanguageID = 2
+                LanguageID = LangEN
             End If
 
 
