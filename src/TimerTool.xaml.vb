@@ -39,8 +39,7 @@ Public Class TimerTool
     Private Sub Window2_Activated() Handles Me.Activated
         If firstTime = True Then
             FirstTimerTask = MainForm.EnableMacro.IsChecked.Value
-            Dim selectedTimerInstance As MainWindow.TimerItemClass =
-                DirectCast(MainForm.TimerList.SelectedItems(0), MainWindow.TimerItemClass)
+            Dim selectedTimerInstance As MainWindow.TimerItemClass = MainForm.TimerList.SelectedItems(0)
             TextTimerName.Text = selectedTimerInstance.TimerName
             firstTime = False
         End If
