@@ -93,20 +93,20 @@ Class File
 
     Public Sub OutText(ByVal str As String, ByVal name As String, Optional ByVal key As Boolean = False)
         Dim sArray() As String = name.Split("\")
-        Dim d1 As String = Nothing
-        Dim d2 As String = Nothing
+        Dim folder As String = Nothing
+        Dim fileName As String = Nothing
         For Each Dstr As String In sArray
-            d2 = Dstr
-            d1 += Dstr & "\"
+            fileName = Dstr
+            folder += Dstr & "\"
         Next
-        d1 = d1.Substring(0, d1.Length - d2.Length - 1)
+        folder = folder.Substring(0, folder.Length - fileName.Length - 1)
 
-        Console.WriteLine(d1)
+        Console.WriteLine(folder)
 
 
 
         If name.IndexOf("\") >= 0 Then
-            Dim di As New System.IO.DirectoryInfo(d1)
+            Dim di As New System.IO.DirectoryInfo(folder)
             'フォルダが存在しないときは作成する
             di.Create()
         End If
